@@ -49,16 +49,16 @@ Public Class Form1
 
         Dim msgboxtext As String
 
-        Dim row As String
+        Dim selectedGuid As String
         ' SelectedRows(0) is the clicked row only because the grid uses full-row selection with
         ' MultiSelect off; a double click with no selection would throw.
-        row = DataGridView1.SelectedRows(0).Cells("GUID").Value
-        Dim row2 As String
-        row2 = DataGridView1.SelectedRows(0).Cells("Version").Value
+        selectedGuid = DataGridView1.SelectedRows(0).Cells("GUID").Value
+        Dim selectedVersion As String
+        selectedVersion = DataGridView1.SelectedRows(0).Cells("Version").Value
         Dim tl As RegistryTypeLibraries.TypeLibrary
         ' The lookup needs both GUID and Version because each grid row is one GUID and version
         ' pair, so one GUID can appear in several rows.
-        tl = tlblist.FindByGUIDAndVersion(row, row2)
+        tl = tlblist.FindByGUIDAndVersion(selectedGuid, selectedVersion)
         msgboxtext = ""
         msgboxtext = msgboxtext & "Name : " & tl.FullName & vbNewLine
         msgboxtext = msgboxtext & "GUID : " & tl.GUID & vbNewLine
