@@ -87,7 +87,7 @@ Public Class Form1
             msgboxtext = msgboxtext & "Number : " & file.Number & vbNewLine & vbNewLine
         Next
 
-        MsgBox(msgboxtext, MsgBoxStyle.OkOnly Or MsgBoxStyle.OkOnly, "Type Library Information")
+        MsgBox(msgboxtext, MsgBoxStyle.OkOnly, "Type Library Information")
 
     End Sub
 End Class
